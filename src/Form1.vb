@@ -274,7 +274,11 @@ oneEnd:
     Private Sub sendButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles sendButton.Click
         If SerialPort.IsOpen Then
             If cmdsListBox.SelectedIndex <> -1 Then
-                Call generalCmd()
+                If uidDone Then
+                    Call generalCmd()
+                Else
+                    Call sendCmd0()
+                End If
             Else
                 MsgBox("No command is selected!", MsgBoxStyle.Exclamation)
             End If
