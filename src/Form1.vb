@@ -548,6 +548,7 @@ oneEnd:
         rxFrm.preamCnt = 0
 
         chk = rxFrm.delimiter
+        str = str & " " & rxFrm.delimiter.ToString
         For index = 0 To rxFrm.addrCnt - 1
             chk = chk Xor rxFrm.address(index)
             str = str & " " & rxFrm.address(index).ToString
@@ -556,6 +557,7 @@ oneEnd:
 
         chk = chk Xor rxFrm.command
         chk = chk Xor rxFrm.dataLen
+        str = str & " " & rxFrm.command.ToString & " " & rxFrm.dataLen.ToString
 
         For index = 0 To rxFrm.dataLen - 1
             chk = chk Xor rxFrm.data(index)
