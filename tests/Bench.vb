@@ -32,6 +32,7 @@ Public Class Bench
     ''' <summary>COM&lt;n&gt; leads to the test, which plays the device with Answer.</summary>
     Public Sub PlayDevice(n As Integer)
         Link(n, "pty,raw,echo=0,link=" & Path.GetFullPath("peer" & n))
+        Assert.True(WaitFor(Function() File.Exists("peer" & n)))
         peer = New FileStream("peer" & n, FileMode.Open, FileAccess.ReadWrite)
     End Sub
 
@@ -40,7 +41,7 @@ Public Class Bench
         File.Delete("COM" & n)
         File.Delete("peer" & n)
         socat = Process.Start(New ProcessStartInfo("socat", "pty,raw,echo=0,link=" & Path.GetFullPath("COM" & n) & " " & other) With {.UseShellExecute = False})
-        Assert.True(WaitFor(Function() File.Exists("COM" & n) And (other.StartsWith("""") Or File.Exists("peer" & n))))
+        Assert.True(WaitFor(Function() File.Exists("COM" & n)))
         Find(Of ComboBox)("comPortNumComboBox").Text = n.ToString
     End Sub
 

@@ -21,7 +21,7 @@ Public Class RuleTests
     <Fact>
     Public Sub Replies_WithWrongCheckByteOrByteCountAreDropped()
         Dim preambles() As Byte = Enumerable.Repeat(CByte(255), 5).ToArray()
-        ' A good answer to command 0 (not an identity: 2 data bytes), and its Rx text.
+        ' A good reply (command 1, 2 status bytes) and its Rx text.
         Dim good() As Byte = preambles.Concat({6, 128, 1, 2, 0, 0, 133}).ToArray()
         Const GOOD_TEXT As String = "255 255 255 255 255 6 128 1 2 0 0 133"
         Using bench As New Bench

@@ -20,7 +20,7 @@ Module Device
             ' Preambles and stray bytes until a master-to-device delimiter.
             Dim delimiter As Integer = input.ReadByte()
             If delimiter < 0 Then Exit Sub
-            If delimiter = &HFF Or (delimiter And &H7) <> &H2 Then Continue Do
+            If (delimiter And &H7) <> &H2 Then Continue Do
 
             Dim address() As Byte = ReadBytes(If((delimiter And &H80) <> 0, 5, 1))
             Dim head() As Byte = ReadBytes(2)
