@@ -20,16 +20,14 @@ Public Module Launcher
         Dim port As SerialPort = GetType(Form1).GetProperty("SerialPort", hidden).GetValue(form)
         Dim onDataReceived As MethodInfo = GetType(SerialPort).GetMethod("OnDataReceived", hidden, Nothing, {GetType(SerialDataReceivedEventArgs)}, Nothing)
         Dim chars As Object = Activator.CreateInstance(GetType(SerialDataReceivedEventArgs), hidden, Nothing, {SerialData.Chars}, Nothing)
-        Dim raise As Action =
-            Sub()
-                ' STOP may have closed the port since the watcher saw bytes.
-                If port.IsOpen AndAlso port.BytesToRead > 0 Then onDataReceived.Invoke(port, {chars})
-            End Sub
+        Dim bytesWait As Func(Of Boolean) = Function() port.IsOpen AndAlso port.BytesToRead > 0
+        ' Asked again on the window's thread: STOP may have closed the port since the watcher saw bytes.
+        Dim raise As Action = Sub() If bytesWait() Then onDataReceived.Invoke(port, {chars})
         Dim watcher As New Threading.Thread(
             Sub()
                 Do Until form.IsDisposed
                     Try
-                        If port.IsOpen AndAlso port.BytesToRead > 0 Then form.Invoke(raise)
+                        If bytesWait() Then form.Invoke(raise)
                     Catch ex As InvalidOperationException
                         ' STOP closed the port, or the window closed, between the checks.
                     End Try
