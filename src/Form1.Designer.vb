@@ -191,7 +191,7 @@ Partial Class Form1
         '
         Me.baudRateComboBox.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.baudRateComboBox.FormattingEnabled = True
-        Me.baudRateComboBox.Items.AddRange(New Object() {"1200", "2400", "4800", "9600", "19200", "38400", "56800"})
+        Me.baudRateComboBox.Items.AddRange(New Object() {"1200", "2400", "4800", "9600", "19200", "38400", "57600"})
         Me.baudRateComboBox.Location = New System.Drawing.Point(661, 5)
         Me.baudRateComboBox.Name = "baudRateComboBox"
         Me.baudRateComboBox.Size = New System.Drawing.Size(62, 21)

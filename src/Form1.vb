@@ -79,6 +79,13 @@ Public Class Form1
         Dim ctrlStateLow As Byte
         Dim frmOk As Boolean
 
+        ' The port raises this event on a worker thread. The frame is read and shown on the
+        ' window's thread, which owns Rx, the response grid and responseOk.
+        If Me.InvokeRequired Then
+            Me.BeginInvoke(New IO.Ports.SerialDataReceivedEventHandler(AddressOf SerialPort_DataReceived), sender, e)
+            Exit Sub
+        End If
+
         While SerialPort.BytesToRead <> 0
 
             rx = SerialPort.ReadByte
@@ -120,6 +127,7 @@ Public Class Form1
                         rxFrm.preamCnt = 0
                         rxFrm.addrCnt = 0
                         rxFrm.dataCnt = 0
+                        rxState = 0
                     End If
                     GoTo oneEnd
                 Case 2
@@ -486,8 +494,7 @@ oneEnd:
                         ' which is sent as 0xFF, 0xFB. Text that is out of range or not a number
                         ' throws and is reported as "Data are not correct!".
                         If varType16_1 < 0 Then
-                            varType16_1 = varType16_1 * -1
-                            varType16_2 = (&H10000 - Convert.ToUInt16(varType16_1))
+                            varType16_2 = (&H10000 - Convert.ToUInt16(varType16_1 * -1))
                         Else
                             varType16_2 = Convert.ToUInt16(varType16_1)
                         End If
@@ -626,6 +633,9 @@ oneEnd:
 
             For varType1 = 0 To (varType - 1)
                 dataTmp1 = "nd"
+                ' A value past the reply's byte count stays "nd": the buffer holds an earlier frame's
+                ' bytes there.
+                If strPtr + If(dataTmp = "u8", 1, 2) > rxFrm.dataLen Then dataTmp = "nd"
 
                 Select Case dataTmp
                     Case "u8"
@@ -732,7 +742,12 @@ oneEnd:
 
     Private Sub ComboBox1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles deviceComboBox.SelectedIndexChanged
 
-        ' "---" changes nothing. The other models preset 9600 baud, 8 data bits, odd parity, 1
+        ' The next START loads the tables of the model chosen now, so the command is picked again
+        ' and its grids are laid out from them.
+        oldIndex = -1
+        cmdsListBox.ClearSelected()
+
+        ' "---" changes no setting. The other models preset 9600 baud, 8 data bits, odd parity, 1
         ' stop bit and a device type, all of which take effect at the next START.
         If Me.deviceComboBox.Text = "---" Then
             Exit Sub

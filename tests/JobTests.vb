@@ -82,6 +82,12 @@ Public Class JobTests
             bench.Pick(3)
             Assert.Equal({"board", "fe address", "memory address", "memory length", "values0"}, bench.Column("requestDataGridView", 0).Take(5))
             Assert.Equal(36, bench.Column("requestDataGridView", 1).Count(Function(v) v = "0"))
+
+            ' The same command again after a model change is laid out from the new model's tables.
+            bench.Click("startStopButton")
+            bench.Start("Uhte Extended")
+            bench.Pick(3)
+            Assert.Equal({"memory address", "memory length", "values0"}, bench.Column("requestDataGridView", 0).Take(3))
         End Using
     End Sub
 
@@ -139,6 +145,9 @@ Public Class JobTests
     Public Sub Reply_ShowsInRxAndFillsResponseGrid()
         Using bench As New Bench
             bench.ConnectDevice(2)
+            ' The port raises DataReceived on a worker thread; Rx is written on the window's.
+            Dim writers As New HashSet(Of Integer)
+            AddHandler bench.Find(Of TextBox)("rxTextBox").TextChanged, Sub() writers.Add(Threading.Thread.CurrentThread.ManagedThreadId)
             bench.Start("Uhte Extended")
             bench.Pick(3)
             bench.SendAndWait()
@@ -149,6 +158,7 @@ Public Class JobTests
             bench.SendAndWait()
             Assert.StartsWith(DevicePreambles & " 134 " & DEVICE_ADDRESS & " 3 37 0 0 1 44 3 11 22 200 0 ", bench.Rx)
             Assert.True(bench.WaitFor(Function() bench.Column("responseDataGridView", 1).Take(6).SequenceEqual({"300", "3", "11", "22", "200", "0"})))
+            Assert.Equal({Threading.Thread.CurrentThread.ManagedThreadId}, writers)
         End Using
     End Sub
 

@@ -42,6 +42,8 @@ Public Class RuleTests
                 bench.Answer(preambles.Concat({6, 128, 1, count}).Concat(good).ToArray())
                 Assert.True(bench.WaitFor(Function() bench.Rx = GOOD_TEXT And list.Enabled, 3))
                 Assert.Empty(bench.Messages)
+                ' It holds only the 2 status bytes: no value is read past them.
+                Assert.True(bench.Column("responseDataGridView", 1).All(Function(v) v = "nd"))
                 bench.Find(Of TextBox)("rxTextBox").Text = ""
             Next count
         End Using

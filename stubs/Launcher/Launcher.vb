@@ -1,8 +1,7 @@
 ' Stand-in for the serial driver's DataReceived notice, which Mono never raises on Linux: runs the
 ' program's own Form1 while a background thread raises its port's own DataReceived event whenever
-' bytes wait, through Mono's internal SerialPort.OnDataReceived. The event runs on the window's
-' thread: Form1's handler writes to its controls, and Mono's Windows Forms and libgdiplus crash
-' when two threads draw at once.
+' bytes wait, through Mono's internal SerialPort.OnDataReceived, as the serial driver raises it on
+' a worker thread.
 Imports System.IO.Ports
 Imports System.Reflection
 
@@ -20,16 +19,13 @@ Public Module Launcher
         Dim port As SerialPort = GetType(Form1).GetProperty("SerialPort", hidden).GetValue(form)
         Dim onDataReceived As MethodInfo = GetType(SerialPort).GetMethod("OnDataReceived", hidden, Nothing, {GetType(SerialDataReceivedEventArgs)}, Nothing)
         Dim chars As Object = Activator.CreateInstance(GetType(SerialDataReceivedEventArgs), hidden, Nothing, {SerialData.Chars}, Nothing)
-        Dim bytesWait As Func(Of Boolean) = Function() port.IsOpen AndAlso port.BytesToRead > 0
-        ' Asked again on the window's thread: STOP may have closed the port since the watcher saw bytes.
-        Dim raise As Action = Sub() If bytesWait() Then onDataReceived.Invoke(port, {chars})
         Dim watcher As New Threading.Thread(
             Sub()
                 Do Until form.IsDisposed
                     Try
-                        If bytesWait() Then form.Invoke(raise)
+                        If port.IsOpen AndAlso port.BytesToRead > 0 Then onDataReceived.Invoke(port, {chars})
                     Catch ex As InvalidOperationException
-                        ' STOP closed the port, or the window closed, between the checks.
+                        ' STOP closed the port between the two checks.
                     End Try
                     Threading.Thread.Sleep(10)
                 Loop
