@@ -427,7 +427,7 @@ oneEnd:
     ''' Walks the request grid in row order and packs each cell into dataFrm. Frame length and
     ''' command come from the table, not from the grid. result stays False on any conversion error.
     ''' </summary>
-    Private Sub dataExatraction(ByRef dataFrm() As Byte, ByRef cmd As Byte, ByRef dataFrmLen As Byte, ByRef result As Boolean)
+    Private Sub dataExtraction(ByRef dataFrm() As Byte, ByRef cmd As Byte, ByRef dataFrmLen As Byte, ByRef result As Boolean)
         Dim oneString As String
         Dim oneWord() As String
         Dim cnt1, cnt2, varType As Byte
@@ -518,7 +518,7 @@ oneEnd:
 
         Dim res As Boolean = False
 
-        Call dataExatraction(dataFrm, cmd, dataFrmLen, res)
+        Call dataExtraction(dataFrm, cmd, dataFrmLen, res)
         If Not (res) Then Exit Sub
 
 
@@ -740,7 +740,7 @@ oneEnd:
 
     End Sub
 
-    Private Sub ComboBox1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles deviceComboBox.SelectedIndexChanged
+    Private Sub deviceComboBox_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles deviceComboBox.SelectedIndexChanged
 
         ' The next START loads the tables of the model chosen now, so the command is picked again
         ' and its grids are laid out from them.
