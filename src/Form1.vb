@@ -5,8 +5,7 @@ Public Class Form1
     Const BURST As Integer = &H1
 
     ''' <summary>
-    ''' Masks the low 3 bits of a delimiter. The receive code uses the same values as literals
-    ''' (&amp;H7 and &amp;H6), so a change here must also be made there.
+    ''' Masks the low 3 bits of a delimiter: the frame type, MASTER2SLAVE or SLAVE2MASTER.
     ''' </summary>
     Const FRAME_TYPE_DETECT As Integer = &H7
     Const ADDR_LONG_DETECT As Integer = &H80
@@ -18,8 +17,7 @@ Public Class Form1
     Const DATA_BUFFER_LEN As Integer = 130
 
     ''' <summary>
-    ''' rxState uses the numeric values of these names. State 6 (RESPONSE_CODE) is never entered:
-    ''' the byte-count state goes straight to DATA.
+    ''' The states of rxState. RESPONSE_CODE is never entered: BYTE_COUNT goes straight to DATA.
     ''' </summary>
     Enum receiveStates As Byte
         PREAMBLES = 0
@@ -55,8 +53,7 @@ Public Class Form1
 
     Dim oldIndex As Int16
 
-    Dim rxStates As receiveStates
-    Dim rxState As Byte
+    Dim rxState As receiveStates
 
     Dim txFrm As stdHartFrame
     Dim rxFrm As stdHartFrame
@@ -75,8 +72,8 @@ Public Class Form1
     Private Sub SerialPort_DataReceived(ByVal sender As Object, ByVal e As System.IO.Ports.SerialDataReceivedEventArgs) Handles SerialPort.DataReceived
 
         Dim rx As Byte
-        Dim ctrlStateHigh As Byte
-        Dim ctrlStateLow As Byte
+        Dim frameType As Byte
+        Dim addressType As Byte
         Dim frmOk As Boolean
 
         ' The port raises this event on a worker thread. The frame is read and shown on the
@@ -93,15 +90,15 @@ Public Class Form1
             Select Case rxState
                 ' Counts 0xFF bytes until PREAM_FIXED_NUM of them have arrived. Other bytes are
                 ' ignored, but they do not reset the count.
-                Case 0
+                Case receiveStates.PREAMBLES
                     If rx = &HFF Then
                         rxFrm.preamCnt = rxFrm.preamCnt + 1
                         If rxFrm.preamCnt = PREAM_FIXED_NUM Then
-                            rxState = 1
+                            rxState = receiveStates.DELIMITER
                         End If
                     End If
                     GoTo oneEnd
-                Case 1
+                Case receiveStates.DELIMITER
                     rxFrm.delimiter = rx
                     ' Extra preambles after the minimum still add to preamCnt, which rxCheck uses
                     ' to rebuild the raw frame text. The count is capped at 255 so the Byte does
@@ -115,59 +112,59 @@ Public Class Form1
                     rxFrm.delimiter = rx
                     ' Only a delimiter whose low 3 bits equal 6 (SLAVE2MASTER) is accepted. Bit
                     ' 0x80 then chooses a 5-byte long address over a 1-byte short one.
-                    ctrlStateHigh = rxFrm.delimiter And &H7
-                    If ctrlStateHigh = &H6 Then
-                        ctrlStateLow = rxFrm.delimiter And &H80
-                        If ctrlStateLow = SHORT_ADDR Then
-                            rxState = 2
+                    frameType = rxFrm.delimiter And FRAME_TYPE_DETECT
+                    If frameType = SLAVE2MASTER Then
+                        addressType = rxFrm.delimiter And ADDR_LONG_DETECT
+                        If addressType = SHORT_ADDR Then
+                            rxState = receiveStates.SHORT_ADDRESS
                         Else
-                            rxState = 3
+                            rxState = receiveStates.LONG_ADDRESS
                         End If
                     Else
                         rxFrm.preamCnt = 0
                         rxFrm.addrCnt = 0
                         rxFrm.dataCnt = 0
-                        rxState = 0
+                        rxState = receiveStates.PREAMBLES
                     End If
                     GoTo oneEnd
-                Case 2
+                Case receiveStates.SHORT_ADDRESS
                     rxFrm.address(rxFrm.addrCnt) = rx
                     rxFrm.addrCnt = 1
-                    rxState = 4
+                    rxState = receiveStates.COMMAND
                     GoTo oneEnd
-                Case 3
+                Case receiveStates.LONG_ADDRESS
                     rxFrm.address(rxFrm.addrCnt) = rx
                     rxFrm.addrCnt = rxFrm.addrCnt + 1
                     If rxFrm.addrCnt = LONG_ADDR_LEN Then
-                        rxState = 4
+                        rxState = receiveStates.COMMAND
                     End If
                     GoTo oneEnd
-                Case 4
+                Case receiveStates.COMMAND
                     rxFrm.command = rx
-                    rxState = 5
+                    rxState = receiveStates.BYTE_COUNT
                     GoTo oneEnd
-                Case 5
+                Case receiveStates.BYTE_COUNT
                     ' A byte count of 0, or one larger than data() (130 bytes), drops the frame
-                    ' and restarts the preamble search. This keeps writes in state 7 inside the
+                    ' and restarts the preamble search. This keeps writes in DATA inside the
                     ' buffer.
                     If rx = 0 Or rx > DATA_BUFFER_LEN Then
                         rxFrm.preamCnt = 0
                         rxFrm.addrCnt = 0
                         rxFrm.dataCnt = 0
-                        rxState = 0
+                        rxState = receiveStates.PREAMBLES
                     Else
                         rxFrm.dataLen = rx
-                        rxState = 7
+                        rxState = receiveStates.DATA
                     End If
                     GoTo oneEnd
-                Case 7
+                Case receiveStates.DATA
                     rxFrm.data(rxFrm.dataCnt) = rx
                     rxFrm.dataCnt = rxFrm.dataCnt + 1
                     If rxFrm.dataLen = rxFrm.dataCnt Then
-                        rxState = 8
+                        rxState = receiveStates.CHECK_BYTE
                     End If
                     GoTo oneEnd
-                Case 8
+                Case receiveStates.CHECK_BYTE
                     rxFrm.crc = rx
                     ' rxCheck also clears preamCnt, addrCnt and dataCnt, so the next frame fills
                     ' from index 0 whether or not the check passes.
@@ -179,7 +176,7 @@ Public Class Form1
                         rxFrm.addrCnt = 0
                         rxFrm.dataCnt = 0
                     End If
-                    rxState = 0
+                    rxState = receiveStates.PREAMBLES
                     GoTo oneEnd
             End Select
 oneEnd:
@@ -191,7 +188,7 @@ oneEnd:
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         oldIndex = -1
 
-        rxState = 0
+        rxState = receiveStates.PREAMBLES
         responseOk = True
 
         rxFrm.preamCnt = 0
@@ -526,7 +523,7 @@ oneEnd:
         ' Long-address request. The delimiter is 0x82, and address byte 0 is 0x80 joined with the
         ' low 6 bits of mfrId. The default 0x1A gives 0x9A.
         txFrm.delimiter = ADDR_LONG_DETECT Or MASTER2SLAVE
-        txFrm.addrCnt = 5
+        txFrm.addrCnt = LONG_ADDR_LEN
         txFrm.address(0) = ADDR_LONG_DETECT Or (mfrId And &H3F)
         txFrm.address(1) = deviceType
         txFrm.address(2) = deviceId(0)
