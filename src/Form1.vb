@@ -97,9 +97,7 @@ Public Class Form1
                             rxState = receiveStates.DELIMITER
                         End If
                     End If
-                    GoTo oneEnd
                 Case receiveStates.DELIMITER
-                    rxFrm.delimiter = rx
                     ' Extra preambles after the minimum still add to preamCnt, which rxCheck uses
                     ' to rebuild the raw frame text. The count is capped at 255 so the Byte does
                     ' not overflow.
@@ -107,7 +105,7 @@ Public Class Form1
                         If rxFrm.preamCnt < &HFF Then
                             rxFrm.preamCnt = rxFrm.preamCnt + 1
                         End If
-                        GoTo oneEnd
+                        Exit Select
                     End If
                     rxFrm.delimiter = rx
                     ' Only a delimiter whose low 3 bits equal 6 (SLAVE2MASTER) is accepted. Bit
@@ -126,23 +124,19 @@ Public Class Form1
                         rxFrm.dataCnt = 0
                         rxState = receiveStates.PREAMBLES
                     End If
-                    GoTo oneEnd
                 Case receiveStates.SHORT_ADDRESS
                     rxFrm.address(rxFrm.addrCnt) = rx
                     rxFrm.addrCnt = 1
                     rxState = receiveStates.COMMAND
-                    GoTo oneEnd
                 Case receiveStates.LONG_ADDRESS
                     rxFrm.address(rxFrm.addrCnt) = rx
                     rxFrm.addrCnt = rxFrm.addrCnt + 1
                     If rxFrm.addrCnt = LONG_ADDR_LEN Then
                         rxState = receiveStates.COMMAND
                     End If
-                    GoTo oneEnd
                 Case receiveStates.COMMAND
                     rxFrm.command = rx
                     rxState = receiveStates.BYTE_COUNT
-                    GoTo oneEnd
                 Case receiveStates.BYTE_COUNT
                     ' A byte count of 0, or one larger than data() (130 bytes), drops the frame
                     ' and restarts the preamble search. This keeps writes in DATA inside the
@@ -156,14 +150,12 @@ Public Class Form1
                         rxFrm.dataLen = rx
                         rxState = receiveStates.DATA
                     End If
-                    GoTo oneEnd
                 Case receiveStates.DATA
                     rxFrm.data(rxFrm.dataCnt) = rx
                     rxFrm.dataCnt = rxFrm.dataCnt + 1
                     If rxFrm.dataLen = rxFrm.dataCnt Then
                         rxState = receiveStates.CHECK_BYTE
                     End If
-                    GoTo oneEnd
                 Case receiveStates.CHECK_BYTE
                     rxFrm.crc = rx
                     ' rxCheck also clears preamCnt, addrCnt and dataCnt, so the next frame fills
@@ -177,9 +169,7 @@ Public Class Form1
                         rxFrm.dataCnt = 0
                     End If
                     rxState = receiveStates.PREAMBLES
-                    GoTo oneEnd
             End Select
-oneEnd:
         End While
     End Sub
     ''' <summary>
