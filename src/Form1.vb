@@ -216,7 +216,7 @@ Public Class Form1
         Dim oneString As String
         Dim oneWord() As String
         Dim oneRow As Int16
-        Dim varType As UInt16
+        Dim varCount As UInt16
 
         requestDataGridView.Rows.Clear()
 
@@ -229,12 +229,12 @@ Public Class Form1
         ' "values,u8,32" gives values0 to values31. Both the packer and the response decoder rely
         ' on this row order.
         For oneRow = 0 To (CType(oneWord(1), Double) - 1)
-            varType = Convert.ToUInt16(oneWord(5 + oneRow * 3))
-            If varType = 1 Then
+            varCount = Convert.ToUInt16(oneWord(5 + oneRow * 3))
+            If varCount = 1 Then
                 Me.requestDataGridView.Rows.Add(oneWord(3 + oneRow * 3), "0")
             Else
                 Dim k As Int16
-                For k = 0 To (varType - 1)
+                For k = 0 To (varCount - 1)
                     Me.requestDataGridView.Rows.Add(oneWord(3 + oneRow * 3) & k.ToString, "0")
                 Next k
             End If
@@ -244,7 +244,7 @@ Public Class Form1
         Dim oneString As String
         Dim oneWord() As String
         Dim oneRow As Int16
-        Dim varType As UInt16
+        Dim varCount As UInt16
 
         responseDataGridView.Rows.Clear()
 
@@ -254,12 +254,12 @@ Public Class Form1
         oneWord = oneString.Split(",")
 
         For oneRow = 0 To (CType(oneWord(1), Double) - 1)
-            varType = Convert.ToUInt16(oneWord(5 + oneRow * 3))
-            If varType = 1 Then
+            varCount = Convert.ToUInt16(oneWord(5 + oneRow * 3))
+            If varCount = 1 Then
                 Me.responseDataGridView.Rows.Add(oneWord(3 + oneRow * 3), "")
             Else
                 Dim k As Int16
-                For k = 0 To (varType - 1)
+                For k = 0 To (varCount - 1)
                     Me.responseDataGridView.Rows.Add(oneWord(3 + oneRow * 3) & k.ToString, "")
                 Next k
             End If
@@ -417,14 +417,14 @@ Public Class Form1
     Private Sub dataExtraction(ByRef dataFrm() As Byte, ByRef cmd As Byte, ByRef dataFrmLen As Byte, ByRef result As Boolean)
         Dim oneString As String
         Dim oneWord() As String
-        Dim cnt1, cnt2, varType As Byte
+        Dim cnt1, cnt2, varCount As Byte
         Dim gridRow As Byte
-        Dim varType16 As UInt16
-        Dim varType16_1 As Int16
-        Dim dataTmp As String
+        Dim u16Value As UInt16
+        Dim i16Value As Int16
+        Dim varType As String
         Dim s As String
         Dim indexVar As Byte
-        Dim varType16_2 As UInt16
+        Dim i16Bits As UInt16
 
         oneString = request(oldIndex)
 
@@ -448,16 +448,16 @@ Public Class Form1
             ' read before indexVar moves on, so the last row of an array still uses that array's
             ' type.
             For gridRow = 0 To (requestDataGridView.Rows.Count - 1)
-                dataTmp = oneWord(4 + indexVar * 3)
-                varType = Convert.ToByte(oneWord(5 + indexVar * 3))
+                varType = oneWord(4 + indexVar * 3)
+                varCount = Convert.ToByte(oneWord(5 + indexVar * 3))
 
-                If varType = 1 Then
+                If varCount = 1 Then
                     indexVar = indexVar + 1
-                ElseIf varType > 1 Then
+                ElseIf varCount > 1 Then
                     ' cnt2 is never reset between fields. A table entry may therefore hold at most
                     ' one field with a count above 1, as the shown tables do.
                     cnt2 = cnt2 + 1
-                    If cnt2 = varType Then
+                    If cnt2 = varCount Then
                         indexVar = indexVar + 1
                     End If
                 End If
@@ -465,29 +465,29 @@ Public Class Form1
 
                 s = CType(requestDataGridView.Rows(gridRow).Cells(1).Value, String)
 
-                Select Case dataTmp
+                Select Case varType
                     Case "u8"
                         dataFrm(cnt1) = Convert.ToByte(s)
                         cnt1 = cnt1 + 1
                     Case "u16"
-                        varType16 = Convert.ToUInt16(s)
+                        u16Value = Convert.ToUInt16(s)
                         ' High byte first. 300 is written as 0x01, 0x2C.
-                        dataFrm(cnt1 + 1) = varType16 And &HFF
-                        dataFrm(cnt1) = (varType16 And &HFF00) >> 8
+                        dataFrm(cnt1 + 1) = u16Value And &HFF
+                        dataFrm(cnt1) = (u16Value And &HFF00) >> 8
                         cnt1 = cnt1 + 2
                     Case "i16"
-                        varType16_1 = Convert.ToInt16(s)
+                        i16Value = Convert.ToInt16(s)
                         ' Negative values become two's complement. -5 gives 65536 - 5 = 65531,
                         ' which is sent as 0xFF, 0xFB. Text that is out of range or not a number
                         ' throws and is reported as "Data are not correct!".
-                        If varType16_1 < 0 Then
-                            varType16_2 = (&H10000 - Convert.ToUInt16(varType16_1 * -1))
+                        If i16Value < 0 Then
+                            i16Bits = (&H10000 - Convert.ToUInt16(i16Value * -1))
                         Else
-                            varType16_2 = Convert.ToUInt16(varType16_1)
+                            i16Bits = Convert.ToUInt16(i16Value)
                         End If
 
-                        dataFrm(cnt1 + 1) = varType16_2 And &HFF
-                        dataFrm(cnt1) = (varType16_2 And &HFF00) >> 8
+                        dataFrm(cnt1 + 1) = i16Bits And &HFF
+                        dataFrm(cnt1) = (i16Bits And &HFF00) >> 8
                         cnt1 = cnt1 + 2
                 End Select
             Next gridRow
@@ -600,10 +600,10 @@ Public Class Form1
         Dim strPtr As Byte
         Dim oneString As String
         Dim oneWord() As String
-        Dim cnt1, gridIndex, varType As Byte
-        Dim varType1 As Int16
-        Dim dataTmp, dataTmp1 As String
-        Dim varType16 As UInt16
+        Dim cnt1, gridIndex, varCount As Byte
+        Dim element As Int16
+        Dim varType, valueText As String
+        Dim i16Bits As UInt16
 
         ' Response values start at data offset 2, so the first two reply bytes are not shown.
         ' Example: response(0) needs 2 + 39 = 41 bytes, which fits in 130.
@@ -615,39 +615,39 @@ Public Class Form1
 
         gridIndex = 0
         For cnt1 = 0 To (CType(oneWord(1), Double) - 1)
-            varType = Convert.ToUInt16(oneWord(5 + cnt1 * 3))
-            dataTmp = oneWord(4 + cnt1 * 3)
+            varCount = Convert.ToUInt16(oneWord(5 + cnt1 * 3))
+            varType = oneWord(4 + cnt1 * 3)
 
-            For varType1 = 0 To (varType - 1)
-                dataTmp1 = "nd"
+            For element = 0 To (varCount - 1)
+                valueText = "nd"
                 ' A value past the reply's byte count stays "nd": the buffer holds an earlier frame's
                 ' bytes there.
-                If strPtr + If(dataTmp = "u8", 1, 2) > rxFrm.dataLen Then dataTmp = "nd"
+                If strPtr + If(varType = "u8", 1, 2) > rxFrm.dataLen Then varType = "nd"
 
-                Select Case dataTmp
+                Select Case varType
                     Case "u8"
-                        dataTmp1 = rxFrm.data(strPtr)
+                        valueText = rxFrm.data(strPtr)
                         strPtr = strPtr + 1
                     Case "u16"
                         ' Big-endian. Bytes 0x01, 0x2C give 1*256 + 44 = 300.
-                        dataTmp1 = (rxFrm.data(strPtr + 1) + rxFrm.data(strPtr) * 256).ToString
+                        valueText = (rxFrm.data(strPtr + 1) + rxFrm.data(strPtr) * 256).ToString
                         strPtr = strPtr + 2
                     Case "i16"
-                        varType16 = rxFrm.data(strPtr + 1) + rxFrm.data(strPtr) * 256
+                        i16Bits = rxFrm.data(strPtr + 1) + rxFrm.data(strPtr) * 256
 
                         ' Two's complement back to signed. 65531 gives (65536 - 65531) * -1 = -5.
-                        If varType16 > 32767 Then
-                            dataTmp1 = ((&H10000 - varType16) * -1).ToString
+                        If i16Bits > 32767 Then
+                            valueText = ((&H10000 - i16Bits) * -1).ToString
                         Else
-                            dataTmp1 = varType16.ToString
+                            valueText = i16Bits.ToString
                         End If
 
                         strPtr = strPtr + 2
                 End Select
 
-                Me.responseDataGridView.Rows.Item(gridIndex).Cells(1).Value = dataTmp1
+                Me.responseDataGridView.Rows.Item(gridIndex).Cells(1).Value = valueText
                 gridIndex = gridIndex + 1
-            Next varType1
+            Next element
 
         Next cnt1
     End Sub
